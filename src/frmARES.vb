@@ -111,7 +111,7 @@ Public Class frmARES
                 Dim l_Date As Date
                 ' A failed call also returns False, so it is reported the same as an unknown
                 ' number.
-                If Not VatVerify(p_In.ToUpper, l_Date, l_Code, l_Address) Then
+                If Not VatVerify(l_Int.ToUpper, l_Date, l_Code, l_Address) Then
                     Return "Nenalezen"
                 Else
                     Return "Ok"
