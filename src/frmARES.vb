@@ -33,7 +33,7 @@ Public Class frmARES
                 ' The first 14 characters hold the VAT number. Only a line repeating the most
                 ' recent CZ number is skipped, so a repeat separated by another number is queried
                 ' again.
-                l_DicPlat = g_Requests(i).Substring(0, 14)
+                l_DicPlat = g_Requests(i).PadRight(14).Substring(0, 14)
                 l_Check += 1
                 ReDim Preserve g_AresDic(l_Check)
                 g_AresDic(l_Check) = l_DicPlat.Substring(2).Trim()
@@ -90,7 +90,7 @@ Public Class frmARES
     End Sub
 
     Private Function Check_Dic(ByVal p_In As String) As String
-        Dim l_Int As String = p_In.Substring(0, 14).Trim
+        Dim l_Int As String = p_In.PadRight(14).Substring(0, 14).Trim
         Dim l_DirImp As String
         Dim l_Banka As String
         If p_In.Length > 14 Then
@@ -109,10 +109,10 @@ Public Class frmARES
                 Dim l_Address As String = ""
                 Dim l_Code As String = ""
                 Dim l_Date As Date
-                ' A failed call also returns False, so it is reported the same as an unknown
-                ' number.
+                ' A failed call also returns False but leaves the date unset, so it is reported
+                ' as a connection error.
                 If Not VatVerify(l_Int.ToUpper, l_Date, l_Code, l_Address) Then
-                    Return "Nenalezen"
+                    Return If(l_Date = Nothing, "Chyba spojeni", "Nenalezen")
                 Else
                     Return "Ok"
                 End If
@@ -160,7 +160,7 @@ Public Class frmARES
                     Next
                     ' A line holding only the VAT number has no account to check, so a reliable
                     ' payer is reported as Ok.
-                    If p_In.Length = 14 Then
+                    If p_In.Length <= 14 Then
                         Return "Ok"
                     Else
                         Return "Nezverejneny ucet"
