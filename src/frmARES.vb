@@ -90,20 +90,20 @@ Public Class frmARES
     End Sub
 
     Private Function Check_Dic(ByVal p_In As String) As String
-        Dim l_Int As String = p_In.PadRight(14).Substring(0, 14).Trim
-        Dim l_DirImp As String
+        Dim l_Dic As String = p_In.PadRight(14).Substring(0, 14).Trim
+        Dim l_CisloUctu As String
         Dim l_Banka As String
         If p_In.Length > 14 Then
             ' The account is in columns 15 to 44 and the bank code follows. Any line longer than
             ' 14 characters must reach column 44, or Substring throws.
-            l_DirImp = p_In.Substring(14, 30).Trim()
+            l_CisloUctu = p_In.Substring(14, 30).Trim()
             l_Banka = p_In.Substring(44).Trim
         Else
-            l_DirImp = Space(16)
+            l_CisloUctu = Space(16)
             l_Banka = Space(4)
         End If
         If Not p_In.ToUpper.StartsWith("CZ") Then
-            If l_Int.Trim = "" Then
+            If l_Dic.Trim = "" Then
                 Return "OK neplatce"
             Else
                 Dim l_Address As String = ""
@@ -111,36 +111,36 @@ Public Class frmARES
                 Dim l_Date As Date
                 ' A failed call also returns False but leaves the date unset, so it is reported
                 ' as a connection error.
-                If Not VatVerify(l_Int.ToUpper, l_Date, l_Code, l_Address) Then
+                If Not VatVerify(l_Dic.ToUpper, l_Date, l_Code, l_Address) Then
                     Return If(l_Date = Nothing, "Chyba spojeni", "Nenalezen")
                 Else
                     Return "Ok"
                 End If
             End If
         End If
-        For Each l_Als As ARES.InformaceOPlatciType In g_AresInfo
-            If l_Als.dic = l_Int.Substring(2) Then
-                If l_Als.nespolehlivyPlatce = ARES.NespolehlivyPlatceType.NENALEZEN Then
+        For Each l_Platce As ARES.InformaceOPlatciType In g_AresInfo
+            If l_Platce.dic = l_Dic.Substring(2) Then
+                If l_Platce.nespolehlivyPlatce = ARES.NespolehlivyPlatceType.NENALEZEN Then
                     Return "Nenalezen"
-                ElseIf l_Als.nespolehlivyPlatce = ARES.NespolehlivyPlatceType.ANO Then
-                    Return "Ano od " & l_Als.datumZverejneniNespolehlivosti.ToString
+                ElseIf l_Platce.nespolehlivyPlatce = ARES.NespolehlivyPlatceType.ANO Then
+                    Return "Ano od " & l_Platce.datumZverejneniNespolehlivosti.ToString
                 Else
-                    If l_Als.zverejneneUcty Is Nothing Then
+                    If l_Platce.zverejneneUcty Is Nothing Then
                         Return "Zadny zverejneny ucet"
                     End If
-                    For Each l_ZvUcet As ARES.ZverejnenyUcetType In l_Als.zverejneneUcty
+                    For Each l_ZvUcet As ARES.ZverejnenyUcetType In l_Platce.zverejneneUcty
                         If TypeOf l_ZvUcet.Item Is ARES.StandardniUcetType Then
                             Dim l_Ucet As ARES.StandardniUcetType = l_ZvUcet.Item
-                            Dim l_Ob As String
+                            Dim l_ZvCislo As String
                             If l_Ucet.predcisli Is Nothing Then
-                                l_Ob = l_Ucet.cislo
+                                l_ZvCislo = l_Ucet.cislo
                             Else
-                                l_Ob = l_Ucet.predcisli & "-" & l_Ucet.cislo.PadLeft(10, "0"c)
+                                l_ZvCislo = l_Ucet.predcisli & "-" & l_Ucet.cislo.PadLeft(10, "0"c)
                             End If
                             ' A prefixed account must appear in the file as prefix, a dash and a
                             ' 10-digit number. For example, prefix 19 with number 123457 must read
                             ' "19-0000123457". Accounts without a prefix are compared unpadded.
-                            If l_Ob = l_DirImp And l_Ucet.kodBanky = l_Banka Then
+                            If l_ZvCislo = l_CisloUctu And l_Ucet.kodBanky = l_Banka Then
                                 If l_ZvUcet.datumZverejneniUkonceniSpecified Then
                                     Return "Ucet neplatny od " & l_ZvUcet.datumZverejneniUkonceni.ToString
                                 Else
@@ -149,7 +149,7 @@ Public Class frmARES
                             End If
                         Else
                             Dim l_Ucet As ARES.NestandardniUcetType = l_ZvUcet.Item
-                            If l_Ucet.cislo = l_DirImp Then
+                            If l_Ucet.cislo = l_CisloUctu Then
                                 If l_ZvUcet.datumZverejneniUkonceniSpecified Then
                                     Return "Ucet neplatny od " & l_ZvUcet.datumZverejneniUkonceni.ToString
                                 Else
