@@ -47,7 +47,7 @@ Public Class frmARES
         ' The service is called with at most g_MaxDic numbers at a time. Smaller lists go in a
         ' single call.
         If g_AresInfo.Length < g_MaxDic Then
-            Dim l_Status As ARES.StatusType = l_Ares.getStatusNespolehlivyPlatce(g_AresDic, g_AresInfo)
+            l_Ares.getStatusNespolehlivyPlatce(g_AresDic, g_AresInfo)
         Else
             Dim l_CheckDic(0) As String
             Dim l_InfoPlatce(0) As ARES.InformaceOPlatciType
@@ -59,7 +59,7 @@ Public Class frmARES
                 ReDim Preserve l_InfoPlatce(l_Poc)
                 l_CheckDic(l_Poc) = g_AresDic(i)
                 If l_Poc = g_MaxDic - 1 Then
-                    Dim l_Status As ARES.StatusType = l_Ares.getStatusNespolehlivyPlatce(l_CheckDic, l_InfoPlatce)
+                    l_Ares.getStatusNespolehlivyPlatce(l_CheckDic, l_InfoPlatce)
                     For j As Integer = 0 To g_MaxDic - 1
                         ' Maps a full batch back to its place. With i = 99 the batch fills entries
                         ' 50 to 99.
@@ -72,7 +72,7 @@ Public Class frmARES
             ' only the remaining numbers. With 120 numbers it sends 20 and writes entries 100 to
             ' 119.
             If l_Poc <> -1 Then
-                Dim l_Status As ARES.StatusType = l_Ares.getStatusNespolehlivyPlatce(l_CheckDic, l_InfoPlatce)
+                l_Ares.getStatusNespolehlivyPlatce(l_CheckDic, l_InfoPlatce)
                 For j As Integer = 0 To l_Poc
                     g_AresInfo(j + g_AresInfo.Length - 1 - l_Poc) = l_InfoPlatce(j)
                 Next
